@@ -6,4 +6,11 @@ Public Class Window1
         ' Empty, non-numeric or out-of-range text makes the conversions throw before GetCode runs.
         txtDigit.Text = TXTPack.Functions.GetCode(CLng(txtOrder.Text), CLng(txtOrderItem.Text), CInt(txtNumber.Text))
     End Sub
+
+    Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
+        ' True: the shipped connection string names a SQL Server Compact file. On failure
+        ' LoadReport has shown its own message.
+        Dim report As New ReportWindow
+        If report.LoadReport(True) Then report.Show()
+    End Sub
 End Class
