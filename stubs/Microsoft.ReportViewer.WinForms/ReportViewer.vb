@@ -25,35 +25,24 @@ Public Class ReportDataSource
 End Class
 
 Public Class LocalReport
-    Private ReadOnly viewer As ReportViewer
-
-    Friend Sub New(ByVal viewer As ReportViewer)
-        Me.viewer = viewer
-    End Sub
-
     ''' <summary>The manifest name of the report definition in the program's assembly.</summary>
     Public Property ReportEmbeddedResource As String
     Public ReadOnly Property DataSources As New List(Of ReportDataSource)
 
+    ' The viewer reads the definition and the data sources anew on each RefreshReport.
     Public Sub Refresh()
-        viewer.RefreshReport()
     End Sub
 End Class
 
 Public Class ReportViewer
     Inherits Control
 
-    Public Sub New()
-        LocalReport = New LocalReport(Me)
-    End Sub
-
-    Public ReadOnly Property LocalReport As LocalReport
+    Public ReadOnly Property LocalReport As New LocalReport
     <System.ComponentModel.DefaultValue(ZoomMode.PageWidth)>
     Public Property ZoomMode As ZoomMode
-    Private displayMode As DisplayMode
 
+    ' The grids have one layout only, whatever the mode.
     Public Sub SetDisplayMode(ByVal mode As DisplayMode)
-        displayMode = mode
     End Sub
 
     Public Sub RefreshReport()
