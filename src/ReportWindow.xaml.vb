@@ -27,6 +27,8 @@ Public Class ReportWindow
             End If
             Dim dt As New DataTable
             da.Fill(dt)
+            da.SelectCommand.Dispose()
+            da.Dispose()
             Dim cmd2 As DbCommand
 
             ' One extra query per ticket type, all on the same open connection.
@@ -44,6 +46,7 @@ Public Class ReportWindow
                 prm.Value = r("TicketType")
                 cmd2.Parameters.Add(prm)
                 r("UsedQty") = cmd2.ExecuteScalar
+                cmd2.Dispose()
             Next
 
             ' The name must match the dataset name inside the embedded report definition.
