@@ -50,7 +50,7 @@ Public Class ReportWindow
             Next
 
             ' The name must match the dataset name inside the embedded report definition.
-            Dim rpt As New Microsoft.Reporting.WinForms.ReportDataSource("dsUsedTickets", DirectCast(dt, DataTable))
+            Dim rpt As New Microsoft.Reporting.WinForms.ReportDataSource("dsUsedTickets", dt)
 
             Me.rptViewer.LocalReport.ReportEmbeddedResource = "TXTAccess.Report.rdlc"
 
